@@ -72,10 +72,10 @@ Module Core
 
         Dim RangeDescription As String = ""
         If RangeText <> "Personal" Then
-            ' RangeText must hold a space unless it is "Personal". The first word becomes the bold
-            ' range keyword and the rest is shown in normal weight, so "Ranged 10" gives "Ranged"
-            ' and "10". This line has to run before RangeText is overwritten below.
-            RangeDescription = Split(RangeText, " ", Limit:=2)(1)
+            ' The first word becomes the bold range keyword and the rest, if any, is shown in normal
+            ' weight, so "Ranged 10" gives "Ranged" and "10". This line has to run before RangeText
+            ' is overwritten below.
+            RangeDescription = If(RangeText.Contains(" "), Split(RangeText, " ", Limit:=2)(1), "")
             RangeText = Split(RangeText, " ", Limit:=2)(0)
             If TargetText.Length > 0 Then
                 TargetText = "Target: <span style='font-weight: normal'>" & TargetText & "</span><br/>"

@@ -49,7 +49,7 @@ Public Class frmMain
     End Function
 
     Private Sub btnGenerate_Click(sender As Object, e As EventArgs) Handles btnGenerate.Click
-        ' Core puts SubTypes right after Source, and needs a space in any range but Personal.
+        ' Core puts SubTypes right after Source, and splits a range into its kind and details.
         Dim SubTypes As String = If(txtKeywords.Text.Length > 0, ", " & txtKeywords.Text, "")
         Dim RangeText As String = If(cboRange.Text = "Personal", cboRange.Text, cboRange.Text & " " & txtRange.Text)
         txtOutput.Text = GeneratePowerHTML(txtName.Text, txtClass.Text, cboType.Text, numLevel.Value, txtDesc.Text, cboFreq.Text,

@@ -55,6 +55,13 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
+    Public Sub ASingleWordRangeHasNoDetails()
+        Dim Html As String = GeneratePowerHTML("Blow", "", "Attack", 1, "", "At-Will", "", "", "Melee", "Standard Action",
+            "", "", "", "", "", "", "", "")
+        Assert.Contains("Melee <span style='font-weight: normal'></span>", Html)
+    End Sub
+
+    <Fact>
     Public Sub EmptySectionsAreLeftOut()
         Dim Html As String = Card()
         Assert.Contains(">Encounter * Arcane<br/>", Html)
